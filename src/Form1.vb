@@ -94,7 +94,12 @@ Partial Public Class Form1
             End If
         End If
 
-        ' Removes the previous buttons before the new set is built.
+        ' Removes the previous buttons, freeing them and their fonts, before the new set is built.
+        Dim oldbut As Integer
+        For oldbut = Me.Controls.Count - 1 To 0 Step -1
+            Me.Controls(oldbut).Font.Dispose()
+            Me.Controls(oldbut).Dispose()
+        Next
         Me.Controls.Clear()
         Dim xpos As Integer
         Dim ypos As Integer
@@ -274,11 +279,14 @@ Partial Public Class Form1
         textWrtr.Write(bigbuts)
         textWrtr.WriteLine("</bigbuts>")
 
+        ' A minimized window's Location is a placeholder far off-screen, so save where it restores to.
+        Dim place As Point = Me.Location
+        If Me.WindowState = FormWindowState.Minimized Then place = Me.RestoreBounds.Location
         textWrtr.WriteLine("<locationX>")
-        textWrtr.Write(Me.Location.X)
+        textWrtr.Write(place.X)
         textWrtr.WriteLine("</locationX>")
         textWrtr.WriteLine("<locationY>")
-        textWrtr.Write(Me.Location.Y)
+        textWrtr.Write(place.Y)
         textWrtr.WriteLine("</locationY>")
         textWrtr.WriteLine("</settings>")
         textWrtr.Close()
